@@ -63,7 +63,7 @@ Public Class JQTDetail
 End Class
 #End Region
 
-Module JoinTableProc
+Public Module JoinTableProc
 #Region "プロシージャ・モジュール"
 	Public Function JoinTable(ByRef _fieldList(,) As String, ByRef _orgtable As DataTable, _
 								ByVal _joinStyle As String, ByRef _joinTable As DataTable, _
