@@ -72,7 +72,7 @@ Public Class JoinTableProcTests
         Assert.Equal({11, 42, 11}, T.Rows.Cast(Of DataRow).Select(Function(R) CInt(R("商品コード"))))
     End Sub
 
-    <Fact> Public Sub J4_DeleteLogAndWriteBack()
+    <Fact> Public Sub J4_J5_DeleteLogWriteBackAndDropLog()
         Dim DS As DataSet = NewDataSet()
         Dim Detail As JQTDetail = NewDetail(DS, "1")
         Dim T As DataTable = Detail.DataTableDetail
@@ -88,5 +88,9 @@ Public Class JoinTableProcTests
         Assert.Null(Org.Rows.Find({1, 42}))
         Assert.Equal(0, T.DataSet.Tables("DataTableDetail_Delete").Rows.Count)
 
+        DropDeleteLogTable(T)
+        Assert.False(T.DataSet.Tables.Contains("DataTableDetail_Delete"))
+        T.Rows(0).Delete()
+        Assert.Equal(1, T.DataSet.Tables("DataTableDetail_Delete").Rows.Count)
     End Sub
 End Class

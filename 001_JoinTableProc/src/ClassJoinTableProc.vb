@@ -316,7 +316,7 @@ Public Module JoinTableProc
 
 #Region "後始末プロシージャー"
 	''' <summary>
-	''' Empties the delete log but keeps the table.
+	''' Drops the delete log table; JoinTableRowDeleting makes it again at the next delete.
 	''' </summary>
 	Public Sub DropDeleteLogTable(ByRef _table As DataTable)
 		Dim T As DataTable
@@ -325,7 +325,7 @@ Public Module JoinTableProc
 		TableName = _table.TableName & "_Delete"
 		For Each T In _table.DataSet.Tables
 			If T.TableName = TableName Then
-				_table.DataSet.Tables(TableName).Clear()
+				_table.DataSet.Tables.Remove(TableName)
 				Exit For
 			End If
 		Next
