@@ -1,0 +1,23 @@
+Imports WindowsApplication9
+
+Public Class Form1Tests
+
+    ' The order that lblCode shows, checked against the master table's current row, and the
+    ' detail grid holding only that order's lines.
+    Private Shared Sub AssertShowsOrder(ByVal F As Form1, ByVal Position As Integer)
+        Dim Master As DataTable = CType(F.Controls("master"), QueryTable.QTMaster).DataTable
+        Dim Detail As DataTable = CType(F.Controls("detail"), QueryTable.QTDetail).DataTable
+        Dim Code As Integer = CInt(Master.Rows(Position)("受注コード"))
+        Assert.Equal(Code.ToString, F.Controls("lblCode").Text)
+        Assert.Equal(Master.Rows(Position)("得意先名").ToString, F.Controls("lblName").Text)
+        Assert.NotEmpty(Detail.Rows)
+        Assert.All(Detail.Rows.Cast(Of DataRow), Sub(R) Assert.Equal(Code, CInt(R("受注コード"))))
+    End Sub
+
+    <Fact> Public Sub P1_StartShowsTheFirstOrderWithItsLines()
+        Using F As New Form1
+            F.Show()
+            AssertShowsOrder(F, 0)
+        End Using
+    End Sub
+End Class
