@@ -118,7 +118,7 @@ Public Class QTDetail
     Public Sub GetProductInfo(ByVal RowNumber As Integer)
         '商品名、単価を取得する
         Dim prodInfo As QTProductInfo = New QTProductInfo
-        prodInfo.Name = "productinfo"
+        prodInfo.Name = "Productinfo"
         prodInfo.Connection = Connection
         prodInfo.DataSet = DataSet
 
