@@ -20,4 +20,15 @@ Public Class Form1Tests
             AssertShowsOrder(F, 0)
         End Using
     End Sub
+
+    ' At the ends the buttons show a modal MsgBox, so only the moves inside are clicked here.
+    <Fact> Public Sub P2_NextAndPreviousMoveTheHeaderAndTheLines()
+        Using F As New Form1
+            F.Show()
+            CType(F.Controls("btnNext"), Button).PerformClick()
+            AssertShowsOrder(F, 1)
+            CType(F.Controls("btnPre"), Button).PerformClick()
+            AssertShowsOrder(F, 0)
+        End Using
+    End Sub
 End Class

@@ -21,6 +21,9 @@ Partial Public Class Form1
         QtMaster1.Connection = Conn
         QtMaster1.DataSet = DS
         QtMaster1.GetResultSet()
+        ' Mono's DataGrid refuses a position change until its window handle exists, and the hidden
+        ' QtMaster1 never gets one by itself; reading Handle creates it, so 次へ and 前へ can move.
+        Dim MasterHandle As IntPtr = QtMaster1.Handle
         'バインドする
         lblCode.DataBindings.Add(New Binding("Text", QtMaster1.DataTable, "受注コード"))
         lblDate.DataBindings.Add(New Binding("Text", QtMaster1.DataTable, "受注日"))
