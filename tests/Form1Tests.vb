@@ -21,6 +21,15 @@ Public Class Form1Tests
         End Using
     End Sub
 
+    <Fact> Public Sub P3_EditingAProductCodeInTheGridFillsNameAndPrice()
+        Using F As New Form1
+            F.Show()
+            Dim Grid As QueryTable.QTDetail = CType(F.Controls("detail"), QueryTable.QTDetail)
+            Grid(0, 1) = 72
+            Assert.Equal({"醤油", "600"}, {Grid(0, 2).ToString, Grid(0, 3).ToString})
+        End Using
+    End Sub
+
     ' At the ends the buttons show a modal MsgBox, so only the moves inside are clicked here.
     <Fact> Public Sub P2_NextAndPreviousMoveTheHeaderAndTheLines()
         Using F As New Form1
