@@ -37,10 +37,12 @@ Public Class QueryTableTests
         Assert.Equal(5, NewDetail(" ", "").DataTable.Rows.Count)
     End Sub
 
-    <Fact> Public Sub Q3_Q4_EditedProductCodeFillsNameAndPriceAndGetProductInfoReadsEachRow()
+    <Fact> Public Sub Q3_Q4_EditedProductCodeFillsNameAndPriceOrIsRefusedAndGetProductInfoReadsEachRow()
         Dim Detail As QTDetail = NewDetail("受注コード = 101", "受注明細.商品コード")
         Detail.DataTable.Rows(0)("商品コード") = 72
         Assert.Equal({"醤油", "600"}, {Detail.DataTable.Rows(0)("商品名"), Detail.DataTable.Rows(0)("単価").ToString})
+        Detail.DataTable.Rows(0)("商品コード") = 99
+        Assert.Equal({"72", "醤油", "600"}, {Detail.DataTable.Rows(0)("商品コード").ToString, Detail.DataTable.Rows(0)("商品名"), Detail.DataTable.Rows(0)("単価").ToString})
         Detail.DataTable.Rows(1)("商品名") = ""
         Detail.GetProductInfo(1)
         Assert.Equal({"味噌", "450"}, {Detail.DataTable.Rows(1)("商品名"), Detail.DataTable.Rows(1)("単価").ToString})

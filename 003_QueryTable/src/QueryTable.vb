@@ -87,7 +87,9 @@ Public Class QTDetail
         sqlSelect = "SELECT 受注コード, 受注明細.商品コード, 商品名, 受注明細.単価, 数量" & _
                     " FROM 商品 INNER JOIN 受注明細 ON 商品.商品コード = 受注明細.商品コード"
         GetresultSetProc()
-        ' This must follow GetResultSetProc, because DataTable is assigned there.
+        ' This must follow GetResultSetProc, because DataTable is assigned there. A reload refills
+        ' the same table, so the handler added by the last load comes off first.
+        RemoveHandler DataTable.ColumnChanging, AddressOf Column_Changing
         AddHandler DataTable.ColumnChanging, AddressOf Column_Changing
     End Sub
 
@@ -110,6 +112,11 @@ Public Class QTDetail
         prodInfo.WhereValue = e.ProposedValue
 
         prodInfo.GetResultSet()
+        ' A code that matches no product is refused: the row keeps its old code, name and price.
+        If prodInfo.DataTable.Rows.Count = 0 Then
+            e.ProposedValue = e.Row("商品コード")
+            Exit Sub
+        End If
         e.Row("商品名") = prodInfo.DataTable.Rows(0)("商品名")
         e.Row("単価") = prodInfo.DataTable.Rows(0)("単価")
 
