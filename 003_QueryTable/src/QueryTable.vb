@@ -43,9 +43,9 @@ Partial Public MustInherit Class QueryTable
         End If
 
         ' DataSetオブジェクト生成済みとする
-        Dim odaCategory As System.Data.OleDb.OleDbDataAdapter = New System.Data.OleDb.OleDbDataAdapter
+        Dim odaSelect As System.Data.OleDb.OleDbDataAdapter = New System.Data.OleDb.OleDbDataAdapter
         'SelectCommandを設定
-        odaCategory.SelectCommand = cmdSelect
+        odaSelect.SelectCommand = cmdSelect
 
         Dim objTable As Data.DataTable
         'テーブルがＤＳ上に既に存在するかチェック
@@ -60,7 +60,7 @@ Partial Public MustInherit Class QueryTable
         Next
 
         ' Fill opens and closes the connection itself if it is closed.
-        odaCategory.Fill(DataSet, Me.Name)
+        odaSelect.Fill(DataSet, Me.Name)
         DataTable = DataSet.Tables(Me.Name)
 
         Me.DataSource = DataTable
@@ -74,7 +74,7 @@ Public Class QTMaster
     Public Sub GetResultSet()
         sqlSelect = "SELECT 受注コード, 受注.得意先コード, 受注日, 得意先名, 都道府県, 住所1" & _
                     " FROM 得意先 INNER JOIN 受注 ON 得意先.得意先コード = 受注.得意先コード"
-        GetresultSetProc()
+        GetResultSetProc()
     End Sub
 
 End Class
@@ -86,7 +86,7 @@ Public Class QTDetail
     Public Sub GetResultSet()
         sqlSelect = "SELECT 受注コード, 受注明細.商品コード, 商品名, 受注明細.単価, 数量" & _
                     " FROM 商品 INNER JOIN 受注明細 ON 商品.商品コード = 受注明細.商品コード"
-        GetresultSetProc()
+        GetResultSetProc()
         ' This must follow GetResultSetProc, because DataTable is assigned there. A reload refills
         ' the same table, so the handler added by the last load comes off first.
         RemoveHandler DataTable.ColumnChanging, AddressOf Column_Changing
@@ -146,6 +146,6 @@ Public Class QTProductInfo
     Public Sub GetResultSet()
         sqlSelect = "SELECT 商品コード, 商品名, 単価" & _
                     " FROM 商品"
-        GetresultSetProc()
+        GetResultSetProc()
     End Sub
 End Class
