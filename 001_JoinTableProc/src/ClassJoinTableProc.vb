@@ -69,14 +69,13 @@ Public Module JoinTableProc
 								ByVal _joinStyle As String, ByRef _joinTable As DataTable, _
 								ByVal _keyField As String, ByVal _rkeyField As String, ByVal _cond As String, ByVal _sort As String, _
 								ByVal _rcond As String, ByVal _rsort As String, ByVal _WorkDataSet As DataSet, ByVal _new_table As String) As DataTable
-		Dim df As DataView = New DataView
+		Dim df As DataView
 		Dim d2 As DataView
 		Dim I, J, K, L As Integer
 		Dim Drow As DataRow
 		Dim Cnt1, Cnt2 As Integer
 		Dim dt0, dt As DataTable
 		Dim Row As DataRow
-		Dim MyDataView As DataView
 		Dim KeyArray(0) As DataColumn
 		Dim Flag As Integer	'結合先にデータが無く行を追加しない時1
 
@@ -85,8 +84,7 @@ Public Module JoinTableProc
 
 		'条件およびソート順が設定されている時
 		If Trim(_cond) <> "" Or Trim(_sort) <> "" Then
-			MyDataView = New DataView(_orgtable, _cond, _sort, DataViewRowState.CurrentRows)
-			df = MyDataView
+			df = New DataView(_orgtable, _cond, _sort, DataViewRowState.CurrentRows)
 		Else
 			df = _orgtable.DefaultView
 		End If
@@ -142,8 +140,7 @@ Public Module JoinTableProc
 			Else
 				' The key value is quoted as a string in the filter expression.
 				Dim Cond As String = _rkeyField & " = '" & df.Item(I)(_keyField) & "'" & _rcond
-				Dim wview2 As DataView = New DataView(_joinTable, Cond, _rsort, DataViewRowState.CurrentRows)
-				d2 = wview2
+				d2 = New DataView(_joinTable, Cond, _rsort, DataViewRowState.CurrentRows)
 				Cnt2 = d2.Count
 			End If
 
@@ -197,7 +194,7 @@ Public Module JoinTableProc
 		Dim DR As DataRow
 		Dim I As Integer
 		Dim T2 As DataTable
-		Dim TableName As Object = _DataTable.TableName & "_Delete"
+		Dim TableName As String = _DataTable.TableName & "_Delete"
 
 		'テーブル存在チェック
 		With _DataTable.DataSet
