@@ -41,7 +41,7 @@ Partial Public Class Form1
         QtDetail1.Order = "受注コード,受注明細.商品コード"
         ' Must run after Position is set, because lblCode only shows the current order's code once
         ' bound. CInt throws if the label is empty or not numeric.
-        QtDetail1.Where = "受注コード = " & CStr(CInt(lblCode.Text))
+        QtDetail1.Where = "受注コード = " & CInt(lblCode.Text)
         QtDetail1.GetResultSet()
 
     End Sub
@@ -52,7 +52,7 @@ Partial Public Class Form1
         Else
             CurrMan.Position -= 1
             ' Position has already moved, so lblCode holds the new order's code here.
-            QtDetail1.Where = "受注コード = " & CStr(CInt(lblCode.Text))
+            QtDetail1.Where = "受注コード = " & CInt(lblCode.Text)
             QtDetail1.GetResultSet()
         End If
     End Sub
@@ -63,7 +63,7 @@ Partial Public Class Form1
         Else
             CurrMan.Position += 1
             ' Same as btnPre: the detail filter is rebuilt from the newly shown code.
-            QtDetail1.Where = "受注コード = " & CStr(CInt(lblCode.Text))
+            QtDetail1.Where = "受注コード = " & CInt(lblCode.Text)
             QtDetail1.GetResultSet()
         End If
     End Sub
