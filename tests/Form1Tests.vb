@@ -14,14 +14,14 @@ Public Class Form1Tests
         Assert.All(Detail.Rows.Cast(Of DataRow), Sub(R) Assert.Equal(Code, CInt(R("受注コード"))))
     End Sub
 
-    <Fact> Public Sub P1_StartShowsTheFirstOrderWithItsLines()
+    <Fact> Public Sub StartShowsTheFirstOrderWithItsLines()
         Using F As New Form1
             F.Show()
             AssertShowsOrder(F, 0)
         End Using
     End Sub
 
-    <Fact> Public Sub P3_EditingAProductCodeInTheGridFillsNameAndPrice()
+    <Fact> Public Sub EditingAProductCodeInTheGridFillsNameAndPrice()
         Using F As New Form1
             F.Show()
             Dim Grid As QueryTable.QTDetail = CType(F.Controls("detail"), QueryTable.QTDetail)
@@ -31,7 +31,7 @@ Public Class Form1Tests
     End Sub
 
     ' At the ends the buttons show a modal MsgBox, so only the moves inside are clicked here.
-    <Fact> Public Sub P2_NextAndPreviousMoveTheHeaderAndTheLines()
+    <Fact> Public Sub NextAndPreviousMoveTheHeaderAndTheLines()
         Using F As New Form1
             F.Show()
             CType(F.Controls("btnNext"), Button).PerformClick()

@@ -36,7 +36,7 @@ Public Class JoinTableProcTests
         Return Detail
     End Function
 
-    <Fact> Public Sub J1_MasterJoinsOrdersWithCustomersSortedAndDropsOrphans()
+    <Fact> Public Sub MasterJoinsOrdersWithCustomersSortedAndDropsOrphans()
         Dim Master As New JQTMaster
         Master.DataSet = NewDataSet() : Master.DataSetJoinTable = New DataSet
         Master.GetResultSet()
@@ -47,7 +47,7 @@ Public Class JoinTableProcTests
         Assert.Equal("大阪府", T.Rows(1)("都道府県"))
     End Sub
 
-    <Fact> Public Sub J2_DetailKeepsOneOrderWithProductNamesAndSubtotal()
+    <Fact> Public Sub DetailKeepsOneOrderWithProductNamesAndSubtotal()
         Dim T As DataTable = NewDetail(NewDataSet(), "1").DataSetJoinTable.Tables("DataTableDetail")
         Assert.Equal(2, T.Rows.Count)
         Assert.Equal("麺", T.Rows(1)("商品名"))
@@ -56,7 +56,7 @@ Public Class JoinTableProcTests
         Assert.Equal(2700, T.Rows(1)("小計"))
     End Sub
 
-    <Fact> Public Sub J3_JoinTableOuterMultipleMatchesAndRerun()
+    <Fact> Public Sub JoinTableOuterMultipleMatchesAndRerun()
         Dim DS As DataSet = NewDataSet()
         Dim Work As New DataSet
         Dim Fld(,) As String = {{"受注", "受注コード"}, {"得意先", "得意先名"}}
@@ -72,7 +72,7 @@ Public Class JoinTableProcTests
         Assert.Equal({11, 42, 11}, T.Rows.Cast(Of DataRow).Select(Function(R) CInt(R("商品コード"))))
     End Sub
 
-    <Fact> Public Sub J4_J5_DeleteLogWriteBackAndDropLog()
+    <Fact> Public Sub DeleteLogWriteBackAndDropLog()
         Dim DS As DataSet = NewDataSet()
         Dim Detail As JQTDetail = NewDetail(DS, "1")
         Dim T As DataTable = Detail.DataTableDetail

@@ -17,7 +17,7 @@ Public Class QueryTableTests
         Return Detail
     End Function
 
-    <Fact> Public Sub Q1_MasterJoinsOrdersWithCustomersAndRefillsTheSameTable()
+    <Fact> Public Sub MasterJoinsOrdersWithCustomersAndRefillsTheSameTable()
         Dim Master As New QTMaster
         Master.Name = "master" : Master.Connection = NewConnection() : Master.DataSet = New DataSet
         Master.GetResultSet()
@@ -30,14 +30,14 @@ Public Class QueryTableTests
         Assert.Equal(#4/3/2026#, Row("受注日"))
     End Sub
 
-    <Fact> Public Sub Q2_DetailGivesOneOrderInTheGivenOrderAndEveryLineWithoutWhere()
+    <Fact> Public Sub DetailGivesOneOrderInTheGivenOrderAndEveryLineWithoutWhere()
         Dim T As DataTable = NewDetail("受注コード = 101", "受注明細.商品コード DESC").DataTable
         Assert.Equal({42, 11}, T.Rows.Cast(Of DataRow).Select(Function(R) CInt(R("商品コード"))))
         Assert.Equal("味噌", T.Rows(0)("商品名"))
         Assert.Equal(5, NewDetail(" ", "").DataTable.Rows.Count)
     End Sub
 
-    <Fact> Public Sub Q3_Q4_EditedProductCodeFillsNameAndPriceOrIsRefusedAndGetProductInfoReadsEachRow()
+    <Fact> Public Sub EditedProductCodeFillsNameAndPriceOrIsRefusedAndGetProductInfoReadsEachRow()
         Dim Detail As QTDetail = NewDetail("受注コード = 101", "受注明細.商品コード")
         Detail.DataTable.Rows(0)("商品コード") = 72
         Assert.Equal({"醤油", "600"}, {Detail.DataTable.Rows(0)("商品名"), Detail.DataTable.Rows(0)("単価").ToString})
